@@ -26,4 +26,15 @@ Public Class Form1Tests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LeavingAnEmptyRequiredFieldPaintsItsBalloon()
+        Using form As New WindowsApplication1.Form1()
+            form.Show()
+            Application.DoEvents()
+            SuperTextBoxTests.Leave(form.Controls("SuperTextBox1"), form.Controls("SuperTextBox2"))
+            ' The Paint handler sets the form's Text when it draws the balloon.
+            Assert.NotEqual("Form1", form.Text)
+        End Using
+    End Sub
+
 End Class

@@ -254,6 +254,8 @@ Public Class SuperTextBox
                 Me.textbox.ForeColor = SystemColors.ControlText
                 Me._isvalid = True
             End If
+            ' Repainting the form with its controls draws or clears the balloon.
+            If Me.ParentForm IsNot Nothing Then Me.ParentForm.Invalidate(True)
         End If
     End Sub
 
@@ -265,6 +267,7 @@ Public Class SuperTextBox
         Else
             Me._isvalid = True
         End If
+        Me.ParentForm.Invalidate(True)
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
