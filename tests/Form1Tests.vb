@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -31,9 +32,14 @@ Public Class Form1Tests
         Using form As New WindowsApplication1.Form1()
             form.Show()
             Application.DoEvents()
-            SuperTextBoxTests.Leave(form.Controls("SuperTextBox1"), form.Controls("SuperTextBox2"))
-            ' The Paint handler sets the form's Text when it draws the balloon.
-            Assert.NotEqual("Form1", form.Text)
+            Dim first As Control = form.Controls("SuperTextBox1")
+            SuperTextBoxTests.Leave(first, form.Controls("SuperTextBox2"))
+            ' The balloon is drawn on the screen in red beside the field, and the caption stays.
+            Using pixel As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(pixel)
+                g.CopyFromScreen(form.PointToScreen(New Point(first.Right + 22, first.Top + first.Height \ 2 + 10)), Point.Empty, pixel.Size)
+                Assert.Equal(Color.Red.ToArgb(), pixel.GetPixel(0, 0).ToArgb())
+            End Using
+            Assert.Equal("Form1", form.Text)
         End Using
     End Sub
 

@@ -1,3 +1,4 @@
+Imports System.ComponentModel
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -71,17 +72,24 @@ Public Class SuperTextBoxTests
         Dim box As New SuperTextBox.SuperTextBox()
         Using form As Form = Host(box)
             Dim label As Control = box.Controls("label")
+            ' A new control holds the position that the designer leaves out as the default.
+            Assert.False(TypeDescriptor.GetProperties(box)("LabelPosition").ShouldSerializeValue(box))
             box.Padding = 7
             box.LabelPosition = SuperTextBox.SuperTextBox.Position.Left
             Assert.Equal(label.Right + 7, Inner(box).Left)
+            box.Width = 300
             box.LabelPosition = SuperTextBox.SuperTextBox.Position.Right
             Assert.Equal(0, Inner(box).Left)
             Assert.Equal(Inner(box).Right + 7, label.Left)
+            Assert.Equal(300, box.Width)
             box.LabelPosition = SuperTextBox.SuperTextBox.Position.Top
             Assert.Equal(label.Bottom + 7, Inner(box).Top)
+            box.MultiLine = True
             box.LabelPosition = SuperTextBox.SuperTextBox.Position.Bottom
             Assert.Equal(0, Inner(box).Top)
             Assert.Equal(Inner(box).Bottom + 7, label.Top)
+            box.Height = 200
+            Assert.Equal(200, box.Height)
             box.Size = New Size(1, 1)
             Assert.True(box.Height >= label.Height + Inner(box).Height + 7)
             Assert.True(box.Width >= label.Width)
@@ -148,21 +156,33 @@ Public Class SuperTextBoxTests
         Dim second As New SuperTextBox.SuperTextBox()
         first.MultiLine = True
         Using form As Form = Host(first, second)
+            Dim clicked As Boolean = False
+            Dim menu As New MenuStrip()
+            Dim shortcut As New ToolStripMenuItem("Go", Nothing, Sub(sender, e) clicked = True)
+            shortcut.ShortcutKeys = Keys.F2
+            menu.Items.Add(shortcut)
+            form.Controls.Add(menu)
             Inner(first).Focus()
             Assert.False(PressEnter(first))
             Assert.Same(first, form.ActiveControl)
+            ' The form's shortcuts still work from a multi-line field.
+            Assert.True(Inner(first).PreProcessMessage(Message.Create(Inner(first).Handle, WM_KEYDOWN, New IntPtr(Keys.F2), IntPtr.Zero)))
+            Assert.True(clicked)
         End Using
     End Sub
 
     <Fact>
     Public Sub RegexValidationFollowsEachChange()
         Dim box As New SuperTextBox.SuperTextBox()
+        Dim other As New SuperTextBox.SuperTextBox()
         box.IsValidated = True
         box.RegexString = "^[0-9]{3}$"
-        Using form As Form = Host(box)
+        Using form As Form = Host(box, other)
             Type(box, "12")
             Assert.False(box.IsValid)
             Assert.Equal(SystemColors.ActiveCaption, Inner(box).ForeColor)
+            Leave(box, other)
+            Assert.False(box.IsValid)
             Type(box, "3")
             Assert.True(box.IsValid)
             Assert.Equal(SystemColors.ControlText, Inner(box).ForeColor)

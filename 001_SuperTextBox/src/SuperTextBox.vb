@@ -50,6 +50,8 @@ Public Class SuperTextBox
         Set(ByVal Value As Boolean)
             If Value Then
                 Me.textbox.PasswordChar = "*"
+            Else
+                Me.textbox.PasswordChar = Nothing
             End If
             _ispasswordfield = Value
         End Set
@@ -134,7 +136,7 @@ Public Class SuperTextBox
         End Set
     End Property 'default to 10
 
-    Private _labelposition As Position = Position.Top
+    Private _labelposition As Position = Position.Left
 
     <DefaultValue(Position.Left)> Property LabelPosition() As Position
         Get
@@ -156,9 +158,9 @@ Public Class SuperTextBox
                     Me.Size = New System.Drawing.Size(Me.textbox.Width + Me.label.Width + _Padding, Me.textbox.Height)
                 Case Position.Right
                     Me.textbox.Location = New System.Drawing.Point(0, 0)
-                    ' The textbox takes 60% of the width. Example: Width 200 gives 120, and the
-                    ' label then starts at 130.
-                    Me.textbox.Size = New System.Drawing.Size(Me.Width * 0.6, Me.Height)
+                    ' The textbox fills the space left of the label. Example: Width 200, label 76,
+                    ' padding 10 gives width 114, and the label then starts at 124.
+                    Me.textbox.Size = New System.Drawing.Size(Me.Width - Me.label.Width - _Padding, Me.Height)
                     Me.label.Location = New System.Drawing.Point(Me.textbox.Width + _Padding, 0)
                     Me.label.TextAlign = ContentAlignment.MiddleLeft
                     Me.Size = New System.Drawing.Size(Me.textbox.Width + Me.label.Width + _Padding, Me.textbox.Height)
@@ -171,8 +173,8 @@ Public Class SuperTextBox
                     Me.Size = New System.Drawing.Size(Me.textbox.Width, Me.label.Height + Me.textbox.Height + _Padding)
                 Case Position.Bottom
                     Me.textbox.Location = New System.Drawing.Point(0, 0)
-                    ' The textbox gets half the control height, and the label is placed below it.
-                    Me.textbox.Size = New System.Drawing.Size(Me.Width, Me.Height * 0.5)
+                    ' The textbox fills the height above the label, and the label is placed below it.
+                    Me.textbox.Size = New System.Drawing.Size(Me.Width, Me.Height - Me.label.Height - _Padding)
                     Me.label.Location = New System.Drawing.Point(0, Me.textbox.Height + _Padding)
                     Me.label.TextAlign = ContentAlignment.TopLeft
                     Me.Size = New System.Drawing.Size(Me.textbox.Width, Me.label.Height + Me.textbox.Height + _Padding)
@@ -260,11 +262,11 @@ Public Class SuperTextBox
     End Sub
 
     Private Sub textbox_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles textbox.Leave
-        ' Leaving the field sets IsValid from the required check alone. That replaces any regex
-        ' result from TextChanged, so non-empty text is reported valid after Leave.
+        ' Leaving the field checks the required rule. A validated field otherwise keeps the regex
+        ' result from TextChanged.
         If Me._isrequired AndAlso Me.textbox.TextLength = 0 Then
             Me._isvalid = False
-        Else
+        ElseIf Not Me._isvalidated Then
             Me._isvalid = True
         End If
         Me.ParentForm.Invalidate(True)
@@ -310,7 +312,7 @@ Public Class SuperTextBox
             Return MyBase.ProcessCmdKey(msg, keyData)
 
         Else
-
+            Return MyBase.ProcessCmdKey(msg, keyData)
         End If
 
     End Function
@@ -329,14 +331,14 @@ Public Class SuperTextBox
             ' The origin sits 25 px right of the control at its vertical middle. The pointer added
             ' later runs from there back to the control's edge.
             g.TranslateTransform(Me.Location.X + Me.Width + 25, Me.Location.Y + (Me.Height / 2))
-            Me.ParentForm.Text = overallLocation.ToString()
 
             ' This CustomPenClass allows us to specify a line color
             Dim CustomPen As New Pen(Color.Red)
             Dim CornerRadius As Single = 5.0F
 
             ' The MeasureString method handles the carraige returns for us
-            Dim textSize As SizeF = g.MeasureString(Me.RegexErrorMsg, Me.Font, New SizeF(Me.ParentForm.Width - Me.Location.X - Me.Width - 50, Me.ParentForm.Height - Me.Location.Y - Me.Height - 50), New StringFormat(StringFormatFlags.LineLimit))
+            Dim MeasureFormat As New StringFormat(StringFormatFlags.LineLimit)
+            Dim textSize As SizeF = g.MeasureString(Me.RegexErrorMsg, Me.Font, New SizeF(Me.ParentForm.Width - Me.Location.X - Me.Width - 50, Me.ParentForm.Height - Me.Location.Y - Me.Height - 50), MeasureFormat)
 
             Dim MyRectangleF As New SizeF(textSize)
             Dim Path As New GraphicsPath()
@@ -368,18 +370,19 @@ Public Class SuperTextBox
             Path.AddLine(0, 0, -25, -10)
             'Shadow
 
-            g.FillPath(New SolidBrush(Color.Black), Path)
+            g.FillPath(Brushes.Black, Path)
 
             ' ------- back fill --------
             g.TranslateTransform(-5, -5)
             ' Shifting by -5,-5 leaves the black fill showing as a shadow down and to the right.
-            g.FillPath(New SolidBrush(Color.Red), Path)
+            g.FillPath(Brushes.Red, Path)
 
             ' -----------front-drawing------
-            g.DrawString(Me.RegexErrorMsg, Me.Font, New SolidBrush(Color.White), New RectangleF(CornerRadius, CornerRadius, textSize.Width, textSize.Height))
+            g.DrawString(Me.RegexErrorMsg, Me.Font, Brushes.White, New RectangleF(CornerRadius, CornerRadius, textSize.Width, textSize.Height))
 
             ' These objects are created on every paint, so they are disposed here.
             Path.Dispose()
+            MeasureFormat.Dispose()
             CustomPen.Dispose()
             g.Dispose()
         End If
