@@ -327,44 +327,38 @@ Public Class SuperTextBox
             Dim g As Graphics = Graphics.FromHwnd(Me.ParentForm.Handle)
             g.SmoothingMode = SmoothingMode.HighQuality
 
-            Dim overallLocation As Point = New Point(Me.ParentForm.Location.X + Me.Location.X, Me.ParentForm.Location.Y + Me.Location.Y)
             ' The origin sits 25 px right of the control at its vertical middle. The pointer added
             ' later runs from there back to the control's edge.
             g.TranslateTransform(Me.Location.X + Me.Width + 25, Me.Location.Y + (Me.Height / 2))
 
-            ' This CustomPenClass allows us to specify a line color
-            Dim CustomPen As New Pen(Color.Red)
             Dim CornerRadius As Single = 5.0F
 
             ' The MeasureString method handles the carraige returns for us
             Dim MeasureFormat As New StringFormat(StringFormatFlags.LineLimit)
             Dim textSize As SizeF = g.MeasureString(Me.RegexErrorMsg, Me.Font, New SizeF(Me.ParentForm.Width - Me.Location.X - Me.Width - 50, Me.ParentForm.Height - Me.Location.Y - Me.Height - 50), MeasureFormat)
 
-            Dim MyRectangleF As New SizeF(textSize)
             Dim Path As New GraphicsPath()
 
             ' top left corner
             Path.AddArc(0.0F, 0.0F, CornerRadius * 2, CornerRadius * 2, 180, 90)
             ' The outline is built clockwise with 5 px corners. The box is the text size plus 10
             ' in each direction. Example: text 100x30 gives a 110x40 balloon.
-            Path.AddLine(CornerRadius, 0, MyRectangleF.Width, 0)
+            Path.AddLine(CornerRadius, 0, textSize.Width, 0)
 
             ' top right corner
-            Path.AddArc(CSng(MyRectangleF.Width), 0.0F, CornerRadius * 2, CornerRadius * 2, 270, 90)
-            Path.AddLine(MyRectangleF.Width + CornerRadius * 2, CornerRadius, MyRectangleF.Width + CornerRadius * 2, MyRectangleF.Height + CornerRadius)
+            Path.AddArc(textSize.Width, 0.0F, CornerRadius * 2, CornerRadius * 2, 270, 90)
+            Path.AddLine(textSize.Width + CornerRadius * 2, CornerRadius, textSize.Width + CornerRadius * 2, textSize.Height + CornerRadius)
 
             ' bottom right corner
-            Path.AddArc(CSng(MyRectangleF.Width + 0), CSng(MyRectangleF.Height), CornerRadius * 2, CornerRadius * 2, 0, 90)
-            Path.AddLine(MyRectangleF.Width, MyRectangleF.Height + CornerRadius * 2, CornerRadius, MyRectangleF.Height + CornerRadius * 2)
+            Path.AddArc(textSize.Width, textSize.Height, CornerRadius * 2, CornerRadius * 2, 0, 90)
+            Path.AddLine(textSize.Width, textSize.Height + CornerRadius * 2, CornerRadius, textSize.Height + CornerRadius * 2)
 
             ' bottom left corner
-            Path.AddArc(0.0F, CSng(MyRectangleF.Height), CornerRadius * 2, CornerRadius * 2, 90, 90)
-            Path.AddLine(0, MyRectangleF.Height, 0, CornerRadius)
+            Path.AddArc(0.0F, textSize.Height, CornerRadius * 2, CornerRadius * 2, 90, 90)
+            Path.AddLine(0, textSize.Height, 0, CornerRadius)
 
             ' Arcs are flattened to line segments before the pointer line is appended.
             Path.Flatten()
-
-            Dim rectf As RectangleF = New RectangleF(Path.GetBounds.X + 10, Path.GetBounds.Y + 10, Path.GetBounds.Width - 10, Path.GetBounds.Height - 10)
 
             ' The pointer ends 25 px left and 10 px up, at the control's right edge.
             Path.AddLine(0, 0, -25, -10)
@@ -383,7 +377,6 @@ Public Class SuperTextBox
             ' These objects are created on every paint, so they are disposed here.
             Path.Dispose()
             MeasureFormat.Dispose()
-            CustomPen.Dispose()
             g.Dispose()
         End If
     End Sub
